@@ -8,6 +8,13 @@ Module Database
     Public dv As DataView
     Dim pad As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
 
+    ' An empty ds and dv typed by fbtv.xsd, so the grid draws before any day is loaded.
+    Public Sub initdb()
+        ds = New DataSet
+        ds.ReadXmlSchema(pad & "\fbtv.xsd")
+        dv = New DataView(ds.Tables("p"))
+    End Sub
+
     ''' <summary>
     ''' dD picks the day to fetch; lDs says whether to also load it into ds and dv.
     ''' </summary>

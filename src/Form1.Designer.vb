@@ -97,6 +97,7 @@ Partial Public Class Form1
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton5)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton6)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton7)
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ToolBar1.ImageList = Me.ImageList1
         Me.ToolBar1.Name = "ToolBar1"
         '

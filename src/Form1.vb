@@ -23,16 +23,16 @@ Partial Public Class Form1
     Dim d0 As Integer                       'begintijd in long
     Dim d0T As DateTime                     'begintijd
     Dim dNu As DateTime                     'actuele datum&tijd
-    Dim zbmp As New Bitmap(60, 306, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
-    Dim bz As New Bitmap(60, 306, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
-    Dim bt As New Bitmap(260, 18, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
-    Dim btgroot As New Bitmap(5100, 18, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
+    Dim zbmp As New Bitmap(60, 306, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+    Dim bz As New Bitmap(60, 306, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+    Dim bt As New Bitmap(260, 18, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+    Dim btgroot As New Bitmap(5100, 18, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
     Dim tijdbuf As Graphics
     Dim teller As Integer
     Dim pb As Graphics
     Dim tbmps As Graphics
-    Dim pbbmp As New Bitmap(260, 306, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
-    Dim buffer As New Bitmap(5100, 306, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
+    Dim pbbmp As New Bitmap(260, 306, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+    Dim buffer As New Bitmap(5100, 306, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
     Dim tstart As Date
     Dim xstart As Integer
     Const regPath As String = "SOFTWARE\FBTV"
@@ -262,7 +262,7 @@ Partial Public Class Form1
         Dim pvState As New SYSTEM_POWER_STATUS_EX
         Dim percent As Integer
 
-        Dim bmp As New Bitmap(16, 16, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
+        Dim bmp As New Bitmap(16, 16, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
         Dim g As Graphics
         If CInt(GetSystemPowerStatusEx(pvState, False)) = 1 Then
             percent = pvState.BatteryLifePercent
@@ -292,8 +292,8 @@ Partial Public Class Form1
         ' Maps 0 to 100 percent to a bar up to 12 pixels high, growing up from y 15. For
         ' example, 50% gives 6 pixels from y 9. If the power query fails, percent stays 0 and
         ' the bar is empty and red.
-        g.FillRectangle(bact, 5, 15 - Int(percent / 8.33), 6, Int(percent / 8.33))
-        g.FillRectangle(zwart, 5, 15 - Int(percent / 8.33), 1, Int(percent / 8.33))
+        g.FillRectangle(bact, 5, 15 - CInt(Int(percent / 8.33)), 6, CInt(Int(percent / 8.33)))
+        g.FillRectangle(zwart, 5, 15 - CInt(Int(percent / 8.33)), 1, CInt(Int(percent / 8.33)))
         ' The seven designed images fill indexes 0 to 6, and index 7 holds the generated
         ' battery icon. The old one is removed first so the count stays at 8 and button 7
         ' always shows the newest.

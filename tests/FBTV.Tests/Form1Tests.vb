@@ -1,0 +1,138 @@
+Imports Microsoft.Win32
+Imports Microsoft.WindowsCE.Forms
+
+''' <summary>J1 and J5 to J11: Form1 started as the program starts it, then used.</summary>
+Public Class Form1Tests
+    Implements IDisposable
+
+    Private f As Form1
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If f IsNot Nothing Then f.Dispose()
+    End Sub
+
+    Private Shared Function NowX() As Integer
+        Return 3 * (dtol(Now) Mod 1440) - 45
+    End Function
+
+    Private Sub Mouse(ByVal handler As String, ByVal x As Integer, ByVal y As Integer)
+        Run(f, handler, f, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    ' The small bitmap on screen shows the large one from (dx, dy).
+    Private Sub AssertShows(ByVal small As String, ByVal large As String, ByVal dx As Integer, ByVal dy As Integer)
+        Dim s As Bitmap = Field(f, small), l As Bitmap = Field(f, large)
+        For x As Integer = 0 To s.Width - 1 Step 3
+            For y As Integer = 0 To Math.Min(s.Height, l.Height - dy) - 1 Step 4
+                Assert.Equal(l.GetPixel(x + dx, y + dy), s.GetPixel(x, y))
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub J1_StartShowsChannelsTimeBarDateAndCurrentTime()
+        Dim before As Integer = NowX()
+        f = Started()
+        Assert.InRange(CInt(Field(f, "nX")), before, NowX())
+        Assert.Equal(datum(Now, True), f.Label1.Text)
+        Assert.Equal("FBTV - " & datum(Now, True), f.Text)
+        Assert.Equal("Ned 1", f.aZ(1))
+        Assert.Same(Field(f, "bz"), f.PictureBox2.Image)
+        Assert.Same(Field(f, "bt"), f.PictureBox3.Image)
+        AssertShows("bt", "btgroot", Field(f, "nX"), 0)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(x) TypeOf x Is frmSplash)
+    End Sub
+
+    <Fact>
+    Public Sub J5_DragThroughTimeIsClampedAndTurnsTheDate()
+        f = Started()
+        Mouse("PictureBox1_MouseDown", 100, 50)
+        Dim nX0 As Integer = Field(f, "nX0")
+        Mouse("PictureBox1_MouseMove", 9000, 50)
+        Assert.Equal(0, Field(f, "nX"))
+        Mouse("PictureBox1_MouseMove", -9000, 50)
+        Assert.Equal(4840, Field(f, "nX"))
+        Assert.Equal(datum(Now.AddDays(1), True), f.Label1.Text)
+        AssertShows("pbbmp", "buffer", 4840, 0)
+        AssertShows("bt", "btgroot", 4840, 0)
+        Mouse("PictureBox1_MouseMove", nX0 - 4000, 50)
+        Assert.Equal(4000, Field(f, "nX"))
+        Assert.Equal(datum(Now, True), f.Label1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub J6_DragChannelsMovesColumnAndGridTogether()
+        f = Started()
+        Mouse("PictureBox2_MouseDown", 10, 100)
+        Mouse("PictureBox2_MouseMove", 10, 70)
+        Assert.Equal(30, Field(f, "nY1"))
+        AssertShows("zbmp", "bz", 0, 30)
+        Mouse("PictureBox2_MouseMove", 10, -500)
+        Assert.Equal(306 - 266, Field(f, "nY1"))
+        AssertShows("pbbmp", "buffer", Field(f, "nX"), 40)
+        Mouse("PictureBox2_MouseMove", 10, 500)
+        Assert.Equal(0, Field(f, "nY1"))
+    End Sub
+
+    <Fact>
+    Public Sub J8_CornerTapScrollsBackToNow()
+        f = Started()
+        Mouse("PictureBox1_MouseDown", 100, 50)
+        Mouse("PictureBox1_MouseMove", 9000, 50)
+        Mouse("Form1_MouseDown", 100, 5)
+        Assert.Equal(0, Field(f, "nX"))
+        Mouse("Form1_MouseDown", 58, 5)
+        Assert.InRange(CInt(Field(f, "nX")), NowX() - 3, NowX())
+        AssertShows("bt", "btgroot", Field(f, "nX"), 0)
+    End Sub
+
+    <Theory>
+    <InlineData("75", "0", 0, 255, 0)>
+    <InlineData("45", "0", 255, 255, 0)>
+    <InlineData("20", "0", 255, 0, 0)>
+    <InlineData(Nothing, Nothing, -1, 0, 0)>
+    <InlineData("75", "1", 0, 255, 0)>
+    Public Sub J9_BatteryIconShowsLevelAndPower(ByVal percent As String, ByVal ac As String, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer)
+        Environment.SetEnvironmentVariable("FBTV_BATTERY", percent)
+        Environment.SetEnvironmentVariable("FBTV_AC", ac)
+        f = Started()
+        Run(f, "Timer1_Tick", f.Timer1, EventArgs.Empty)
+        Run(f, "Timer1_Tick", f.Timer1, EventArgs.Empty)
+        Assert.Equal(8, f.ImageList1.Images.Count)
+        Assert.Equal(7, f.ToolBarButton7.ImageIndex)
+        Dim icon As New Bitmap(f.ImageList1.Images(7))
+        If r < 0 Then
+            Assert.Equal(icon.GetPixel(7, 2), icon.GetPixel(7, 14)) ' no bar when the device does not answer
+        Else
+            Assert.Equal(Color.FromArgb(r, g, b).ToArgb(), icon.GetPixel(7, 14).ToArgb())
+        End If
+        Assert.Equal(ac = "1", icon.GetPixel(9, 1).R = 255) ' the lightning on external power
+    End Sub
+
+    <Fact>
+    Public Sub J10_OrientationSwitchIsSavedAndRestored()
+        f = Started()
+        SystemSettings.ScreenOrientation = ScreenOrientation.Angle0
+        Run(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBarButton6))
+        Assert.Equal(ScreenOrientation.Angle270, SystemSettings.ScreenOrientation)
+        Assert.Equal("L", Registry.CurrentUser.OpenSubKey("SOFTWARE\FBTV").GetValue("Ori"))
+        f.Dispose()
+        SystemSettings.ScreenOrientation = ScreenOrientation.Angle0
+        f = Started()
+        Assert.Equal(ScreenOrientation.Angle270, SystemSettings.ScreenOrientation)
+        Run(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBarButton6))
+        Assert.Equal(ScreenOrientation.Angle0, SystemSettings.ScreenOrientation)
+        Assert.Equal("P", Registry.CurrentUser.OpenSubKey("SOFTWARE\FBTV").GetValue("Ori"))
+    End Sub
+
+    <Fact>
+    Public Sub J11_AfsluitenSavesOrientationAndEnds()
+        f = Started()
+        SystemSettings.ScreenOrientation = ScreenOrientation.Angle270
+        Run(f, "MenuItem3_Click", f.MenuItem3, EventArgs.Empty)
+        Assert.Equal("L", Registry.CurrentUser.OpenSubKey("SOFTWARE\FBTV").GetValue("Ori"))
+        Assert.Equal(ScreenOrientation.Angle0, SystemSettings.ScreenOrientation)
+        Assert.Empty(Application.OpenForms)
+    End Sub
+
+End Class
