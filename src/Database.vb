@@ -44,9 +44,9 @@ Module Database
         For Each i In TBD
             verwijderen = True
             For j = 0 To 4
-                ' Exact full-path match, so any .dat outside today and the next four days is
-                ' deleted.
-                If i = gDs(j) Then verwijderen = False
+                ' Full-path match with either separator, so any .dat outside today and the next
+                ' four days is deleted.
+                If i.Replace("\", "/") = gDs(j).Replace("\", "/") Then verwijderen = False
             Next
             If verwijderen Then
                 File.Delete(i)

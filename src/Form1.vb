@@ -247,6 +247,7 @@ Partial Public Class Form1
             End If
         Next
         ' The red line marks dNow relative to the day start and spans only the first 11 rows.
+        dNow = dtol(Now)
         gMulti.DrawLine(prood, 3 * (dNow - d0), 0, 3 * (dNow - d0), zH * 11)
         pb.DrawImage(buffer, -nX, 0)
         PictureBox1.Image = pbbmp

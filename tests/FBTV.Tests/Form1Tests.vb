@@ -75,6 +75,23 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub J7_HoldOnAProgrammeOpensItsDetails()
+        Dim nu As Integer = dtol(Now)
+        WriteDay(Now, Row(1, nu - 30, 120, 1, "Sport"), Row(2, nu - 30, 120, 3, "Journaal"))
+        f = Started()
+        Mouse("PictureBox1_MouseDown", 45, zH + 5)
+        Pump(Function() Not f.Tdetail.Enabled)
+        Dim details As Form2 = Global.FBTV.My.MyProject.Forms.Form2
+        Assert.True(details.Visible)
+        Assert.Equal("Ned 2" & vbCrLf & Format(ltod(nu - 30), "HH:mm") & " - " & Format(ltod(nu + 90), "HH:mm") & vbCrLf & "Journaal", details.Label1.Text)
+        details.Close()
+        ' A move of more than 2 pixels is a drag, and opens nothing.
+        Mouse("PictureBox1_MouseDown", 45, zH + 5)
+        Mouse("PictureBox1_MouseMove", 49, zH + 5)
+        Assert.False(f.Tdetail.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub J8_CornerTapScrollsBackToNow()
         f = Started()
         Mouse("PictureBox1_MouseDown", 100, 50)

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.IO.Compression
+Imports System.Net
 Imports System.Reflection
 
 ''' <summary>
@@ -9,6 +10,20 @@ Imports System.Reflection
 Module Helpers
 
     Public ReadOnly pad As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
+    Public ReadOnly tvServer As New WebProxy("127.0.0.1", tvdata.Server.Port)
+
+    ' The TV data stand-in runs beside the tests, and FBTV reaches it as its proxy.
+    Sub New()
+        Dim serve As New Threading.Thread(Sub() tvdata.Server.Main({Path.Combine(pad, "schedule.txt")}))
+        serve.IsBackground = True
+        serve.Start()
+        For wait As Integer = 1 To 100
+            If NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveTcpListeners().Any(Function(l) l.Port = tvdata.Server.Port) Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
+        WebRequest.DefaultWebProxy = tvServer
+    End Sub
+
     Function Run(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Function
