@@ -6,8 +6,8 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 Public Module Algemeen
 
-    ''' <summary>Row height of a channel in the grid and of the time bar.</summary>
-    Public Const zH As Integer = 17
+    ''' <summary>Row height of a channel in the grid and of the time bar; 17 rows fill the 306-pixel buffers.</summary>
+    Public Const zH As Integer = 18
 
     ''' <summary>Background colours of the programme blocks, indexed by C And &amp;HF.</summary>
     Public aC() As Color = {Color.MidnightBlue, Color.DarkGreen, Color.DarkRed, Color.DarkSlateGray, _

@@ -77,6 +77,13 @@ Module Database
                 fStream.Close()
                 response.Close()
             Catch ex As Exception
+                ' A download that breaks off leaves no partial file, so the next call fetches
+                ' the day again.
+                If fStream IsNot Nothing Then
+                    fStream.Close()
+                    File.Delete(pad & "\" & dtos(dD) & ".dat")
+                End If
+                If response IsNot Nothing Then response.Close()
                 MessageBox.Show("Error: data kan niet gedownload worden")
             End Try
         End If

@@ -155,6 +155,7 @@ Partial Public Class Form1
         ' Scrolls so the current minute of the day sits 45 pixels, or 15 minutes, from the
         ' left edge. For example, 20:00 is 1200 minutes and gives nX 3555.
         nX = 3 * (dtol(Now) Mod 1440) - 45
+        If nX < 0 Then nX = 0
         nX0 = 0
         nY = 0
         nY0 = 0
@@ -226,14 +227,14 @@ Partial Public Class Form1
             aantal = row("Z")
             xX = 3 * (row("S") - bitmapstart)
             ' A programme that starts before the bitmap's day is drawn from the left edge
-            ' instead of at a negative x.
+            ' instead of at a negative x, up to its real end.
             If xX < 0 Then xX = -1
             ' Only the low four bits of C choose the colour, so the index stays within 0 to
             ' 15.
             bgray.Color = aC(row("C") And &HF)
-            gMulti.FillRectangle(bgray, xX + 1, zH * aantal - zH, row("L") * 3 - 1, zH - 1)
+            gMulti.FillRectangle(bgray, xX + 1, zH * aantal - zH, 3 * (row("S") + row("L") - bitmapstart) - xX - 1, zH - 1)
             gMulti.DrawLine(pwit, xX, zH * aantal - zH, xX, zH * aantal - 2)
-            gMulti.DrawLine(pgray, xX, zH * aantal - 1, xX + row("L") * 3, zH * aantal - 1)
+            gMulti.DrawLine(pgray, xX, zH * aantal - 1, 3 * (row("S") + row("L") - bitmapstart), zH * aantal - 1)
             If xX < 0 Then xX = -1
             gMulti.DrawString(row("T"), aFont, bwit, xX + 3, zH * aantal - zH)
 
@@ -305,6 +306,10 @@ Partial Public Class Form1
         If pvState.ACLineStatus = 1 Then
             g.DrawImage(My.Resources.bliksem, r, 0, 0, 16, 16, GraphicsUnit.Pixel, ia)
         End If
+        g.Dispose()
+        ia.Dispose()
+        bact.Dispose()
+        zwart.Dispose()
         ImageList1.Images.Add(bmp)
         ToolBarButton7.ImageIndex = 7
         Me.Refresh()
@@ -366,6 +371,7 @@ Partial Public Class Form1
         PictureBox2.Refresh()
         PictureBox1.Refresh()
         ydetail = nY1 + e.Y
+        gz.Dispose()
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
@@ -446,9 +452,9 @@ Partial Public Class Form1
         Dim row As DataRow
         Dim rowarray As DataRow()
         Dim z, x As Integer
-        ' Row number is 1-based and is found by integer division of the buffer y by 17. For
-        ' example, ydetail 40 gives row 3.
-        z = Int(ydetail / 17) + 1
+        ' Row number is 1-based and is found by integer division of the buffer y by the row
+        ' height zH. For example, ydetail 40 gives row 3.
+        z = Int(ydetail / zH) + 1
         x = xDetail
         Tdetail.Enabled = False
         ' Matches the programme on row z whose span from S to S+L covers minute x. Where one
@@ -523,7 +529,7 @@ Partial Public Class Form1
             PictureBox2.Image = zbmp
             PictureBox2.Refresh()
             PictureBox1.Refresh()
-
+            gz.Dispose()
         End If
     End Sub
 
@@ -538,6 +544,7 @@ Partial Public Class Form1
         ' A tap in the top-left 60 × 20 corner scrolls back to the current time.
         If e.X < 60 And e.Y < 20 Then
             nX = 3 * (dtol(Now) Mod 1440) - 45
+            If nX < 0 Then nX = 0
             pb.DrawImage(buffer, -nX, -nY1)
             PictureBox1.Image = pbbmp
             tbmps.DrawImage(btgroot, -nX, 0)

@@ -53,6 +53,21 @@ Public Class DatabaseTests
         Assert.Equal(0, dv.Table.Rows.Count)
         Assert.Same(Field(f, "pbbmp"), f.PictureBox1.Image)
         Assert.Equal("Ned 1", f.aZ(1))
+        ' A connection that breaks off partway leaves no file, so the day is fetched again.
+        Dim breaks As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        breaks.Start()
+        breaks.BeginAcceptTcpClient(Sub(r)
+                                        Using client = breaks.EndAcceptTcpClient(r), reader As New StreamReader(client.GetStream())
+                                            Do Until String.IsNullOrEmpty(reader.ReadLine())
+                                            Loop
+                                            Dim part As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Transfer-Encoding: chunked" & vbCrLf & vbCrLf & "4" & vbCrLf & "deel" & vbCrLf)
+                                            client.GetStream().Write(part, 0, part.Length)
+                                        End Using
+                                    End Sub, Nothing)
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(breaks.LocalEndpoint, IPEndPoint).Port)
+        Assert.Equal({"Error: data kan niet gedownload worden"}, Messages(Sub() OpenDatabases(Now, False)))
+        breaks.Stop()
+        Assert.False(File.Exists(DayFile(0)))
         File.WriteAllText(DayFile(0), "geen gzip")
         shown = Messages(Sub() OpenDatabases(Now, True))
         Assert.Equal({"Error: Bestand bevat ongeldge data", "Error: Data kan niet geladen worden"}, shown)

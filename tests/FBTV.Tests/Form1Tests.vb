@@ -77,13 +77,20 @@ Public Class Form1Tests
     <Fact>
     Public Sub J7_HoldOnAProgrammeOpensItsDetails()
         Dim nu As Integer = dtol(Now)
-        WriteDay(Now, Row(1, nu - 30, 120, 1, "Sport"), Row(2, nu - 30, 120, 3, "Journaal"))
+        WriteDay(Now, Row(1, nu - 30, 120, 1, "Sport"), Row(2, nu - 30, 120, 3, "Journaal"), Row(17, nu - 30, 120, 5, "Dieren"))
         f = Started()
         Mouse("PictureBox1_MouseDown", 45, zH + 5)
         Pump(Function() Not f.Tdetail.Enabled)
         Dim details As Form2 = Global.FBTV.My.MyProject.Forms.Form2
         Assert.True(details.Visible)
         Assert.Equal("Ned 2" & vbCrLf & Format(ltod(nu - 30), "HH:mm") & " - " & Format(ltod(nu + 90), "HH:mm") & vbCrLf & "Journaal", details.Label1.Text)
+        details.Close()
+        ' The 17 rows fill the 306-pixel grid, so its bottom pixels are the last channel.
+        Mouse("PictureBox1_MouseDown", 45, 300)
+        Pump(Function() Not f.Tdetail.Enabled)
+        details = Global.FBTV.My.MyProject.Forms.Form2
+        Assert.True(details.Visible)
+        Assert.StartsWith("Animal Pl." & vbCrLf, details.Label1.Text)
         details.Close()
         ' A move of more than 2 pixels is a drag, and opens nothing.
         Mouse("PictureBox1_MouseDown", 45, zH + 5)
