@@ -12,7 +12,7 @@ Public Class Form1Tests
     End Sub
 
     Private Shared Function NowX() As Integer
-        Return 3 * (dtol(Now) Mod 1440) - 45
+        Return Math.Max(0, 3 * (dtol(Now) Mod 1440) - 45)
     End Function
 
     Private Sub Mouse(ByVal handler As String, ByVal x As Integer, ByVal y As Integer)
