@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Net
 
-''' <summary>J2 to J4 and J12: a day from the TV data stand-in to the grid.</summary>
+''' <summary>A day from the TV data stand-in to the grid.</summary>
 Public Class DatabaseTests
     Implements IDisposable
 
@@ -27,7 +27,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub J2_StartFetchesLoadsAndDrawsTheDay()
+    Public Sub StartFetchesLoadsAndDrawsTheDay()
         Dim shown As List(Of String) = Nothing
         f = Started(shown)
         Assert.Empty(shown)
@@ -44,7 +44,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub J2_NoServerOrBadDataShowsMessagesAndTheGridStillDraws()
+    Public Sub NoServerOrBadDataShowsMessagesAndTheGridStillDraws()
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", 1)
         Dim shown As List(Of String) = Nothing
         f = Started(shown)
@@ -74,7 +74,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub J3_KeepsTodayAndTheNextFourDaysAndFetchesNoneAgain()
+    Public Sub KeepsTodayAndTheNextFourDaysAndFetchesNoneAgain()
         WriteDay(Now.AddDays(-1))
         WriteDay(Now.AddDays(5))
         WriteDay(Now.AddDays(2), Row(3, dtol(Now.AddDays(2).Date) + 600, 60, 1, "Bewaard"))
@@ -86,7 +86,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub J4_DayButtonsShowThatDay()
+    Public Sub DayButtonsShowThatDay()
         f = Started()
         Dim buttons() As ToolBarButton = {f.ToolBarButton1, f.ToolBarButton2, f.ToolBarButton3, f.ToolBarButton4, f.ToolBarButton5}
         For days As Integer = 4 To 0 Step -1
@@ -101,7 +101,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub J12_RedLineMarksNowOnTodayOnly()
+    Public Sub RedLineMarksNowOnTodayOnly()
         f = Started()
         Dim x As Integer = 3 * (Field(f, "dNow") - dtol(Now.Date))
         Assert.InRange(CInt(Field(f, "dNow")), dtol(Now) - 1, dtol(Now))

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports Microsoft.WindowsCE.Forms
 
-''' <summary>J1 and J5 to J11: Form1 started as the program starts it, then used.</summary>
+''' <summary>Form1 started as the program starts it, then used.</summary>
 Public Class Form1Tests
     Implements IDisposable
 
@@ -30,7 +30,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J1_StartShowsChannelsTimeBarDateAndCurrentTime()
+    Public Sub StartShowsChannelsTimeBarDateAndCurrentTime()
         Dim before As Integer = NowX()
         f = Started()
         Assert.InRange(CInt(Field(f, "nX")), before, NowX())
@@ -44,7 +44,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J5_DragThroughTimeIsClampedAndTurnsTheDate()
+    Public Sub DragThroughTimeIsClampedAndTurnsTheDate()
         f = Started()
         Mouse("PictureBox1_MouseDown", 100, 50)
         Dim nX0 As Integer = Field(f, "nX0")
@@ -61,8 +61,9 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J6_DragChannelsMovesColumnAndGridTogether()
+    Public Sub DragChannelsMovesColumnAndGridTogether()
         f = Started()
+        SystemSettings.ScreenOrientation = ScreenOrientation.Angle0 ' another test may have saved "L"
         Mouse("PictureBox2_MouseDown", 10, 100)
         Mouse("PictureBox2_MouseMove", 10, 70)
         Assert.Equal(30, Field(f, "nY1"))
@@ -75,7 +76,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J7_HoldOnAProgrammeOpensItsDetails()
+    Public Sub HoldOnAProgrammeOpensItsDetails()
         Dim nu As Integer = dtol(Now)
         WriteDay(Now, Row(1, nu - 30, 120, 1, "Sport"), Row(2, nu - 30, 120, 3, "Journaal"), Row(17, nu - 30, 120, 5, "Dieren"))
         f = Started()
@@ -99,7 +100,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J8_CornerTapScrollsBackToNow()
+    Public Sub CornerTapScrollsBackToNow()
         f = Started()
         Mouse("PictureBox1_MouseDown", 100, 50)
         Mouse("PictureBox1_MouseMove", 9000, 50)
@@ -116,7 +117,7 @@ Public Class Form1Tests
     <InlineData("20", "0", 255, 0, 0)>
     <InlineData(Nothing, Nothing, -1, 0, 0)>
     <InlineData("75", "1", 0, 255, 0)>
-    Public Sub J9_BatteryIconShowsLevelAndPower(ByVal percent As String, ByVal ac As String, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer)
+    Public Sub BatteryIconShowsLevelAndPower(ByVal percent As String, ByVal ac As String, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer)
         Environment.SetEnvironmentVariable("FBTV_BATTERY", percent)
         Environment.SetEnvironmentVariable("FBTV_AC", ac)
         f = Started()
@@ -134,7 +135,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J10_OrientationSwitchIsSavedAndRestored()
+    Public Sub OrientationSwitchIsSavedAndRestored()
         f = Started()
         SystemSettings.ScreenOrientation = ScreenOrientation.Angle0
         Run(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBarButton6))
@@ -150,7 +151,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J11_AfsluitenSavesOrientationAndEnds()
+    Public Sub AfsluitenSavesOrientationAndEnds()
         f = Started()
         SystemSettings.ScreenOrientation = ScreenOrientation.Angle270
         Run(f, "MenuItem3_Click", f.MenuItem3, EventArgs.Empty)
