@@ -22,7 +22,7 @@ Module Database
 
         Dim i As String, TBD() As String
         Dim verwijderen As Boolean
-        Dim uptodate As Boolean = False
+        Dim downloaden As Boolean = False
         Dim j As Integer
         Dim gDs(5) As String
         Dim response As WebResponse
@@ -52,15 +52,14 @@ Module Database
                 File.Delete(i)
             End If
         Next
-        ' uptodate becomes True when the day's file is absent, and that triggers the download
-        ' below.
+        ' The day is downloaded only when its file is absent.
         If File.Exists(pad & "\" & dtos(dD) & ".dat") Then
-            uptodate = False
+            downloaden = False
         Else
-            uptodate = True
+            downloaden = True
         End If
 
-        If uptodate Then
+        If downloaden Then
             Try
                 request = WebRequest.Create("http://www.tvdata.example/FBTV/" & dtos(dD) & ".gz")
                 response = request.GetResponse
@@ -89,19 +88,19 @@ Module Database
         End If
 
         If lDs Then
-            Dim sourcestream1, destinationstream1 As Stream
+            Dim sourcestream, destinationstream As Stream
             ds = New DataSet
             Try 'Read the database        
                 ' The schema is read before the data so columns take the types from fbtv.xsd
                 ' instead of inferred ones.
                 ds.ReadXmlSchema(pad & "\fbtv.xsd")
-                sourcestream1 = New FileStream(pad & "\" & dtos(dD) & ".dat", FileMode.Open, FileAccess.Read)
-                destinationstream1 = New FileStream(pad & "\temp.tmp", FileMode.Create)
+                sourcestream = New FileStream(pad & "\" & dtos(dD) & ".dat", FileMode.Open, FileAccess.Read)
+                destinationstream = New FileStream(pad & "\temp.tmp", FileMode.Create)
                 ' Decompress shows its own message on bad data and does not throw, so loading
                 ' carries on.
-                gzip.Decompress(sourcestream1, destinationstream1)
-                sourcestream1.Close()
-                destinationstream1.Close()
+                gzip.Decompress(sourcestream, destinationstream)
+                sourcestream.Close()
+                destinationstream.Close()
                 ds.ReadXml(pad & "\temp.tmp")
                 File.Delete(pad & "\temp.tmp")
                 dv = New DataView(ds.Tables("p"))
