@@ -167,7 +167,6 @@ Partial Public Class Form1
     End Sub
     Private Sub teken(ByVal bitmapstart As Integer)
 
-        Dim bMulti As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim gMulti As Graphics = Graphics.FromImage(buffer)
         Dim row As DataRowView
         Dim xX As Integer
@@ -179,12 +178,9 @@ Partial Public Class Form1
 
         Dim g As Graphics = Graphics.FromImage(bz)
         Dim zwart As Brush = New SolidBrush(Color.Black)
-        Dim bzwart As Pen = New Pen(Color.Black, 1)
         Dim pgray As Pen = New Pen(Color.FromArgb(80, 80, 80), 1)
-        Dim pblauw As Pen = New Pen(Color.Blue, 1)
         Dim prood As Pen = New Pen(Color.Red, 1)
         Dim pwit As Pen = New Pen(Color.FromArgb(160, 160, 160), 1)
-        Dim bblauw As Brush = New SolidBrush(Color.LightSkyBlue)
         Dim bwit As Brush = New SolidBrush(Color.AntiqueWhite)
         Dim bgray As SolidBrush = New SolidBrush(Color.DarkGray)
 
@@ -266,7 +262,7 @@ Partial Public Class Form1
 
         Dim bmp As New Bitmap(16, 16, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
         Dim g As Graphics
-        If CInt(GetSystemPowerStatusEx(pvState, False)) = 1 Then
+        If GetSystemPowerStatusEx(pvState, False) = 1 Then
             percent = pvState.BatteryLifePercent
         End If
 
@@ -435,8 +431,6 @@ Partial Public Class Form1
 
 
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
-        Dim ts As TimeSpan
-        ts = Now - tstart
         xstart = e.X - xstart
         Tdetail.Enabled = False
         Taccelmeasure.Enabled = False
@@ -449,7 +443,6 @@ Partial Public Class Form1
     ''' once.
     ''' </summary>
     Private Sub Tdetail_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tdetail.Tick
-        Dim row As DataRow
         Dim rowarray As DataRow()
         Dim z, x As Integer
         ' Row number is 1-based and is found by integer division of the buffer y by the row
@@ -463,7 +456,6 @@ Partial Public Class Form1
         rowarray = dv.Table.Select("S +L >= " & x.ToString & " AND S <= " & x.ToString & " AND Z =" & z.ToString)
 
         If rowarray.Length > 0 Then
-            row = rowarray(0)
             Form2.Show()
             Form2.setdata(rowarray(0))
         End If
