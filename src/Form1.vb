@@ -167,13 +167,13 @@ Partial Public Class Form1
     End Sub
     Private Sub teken(ByVal bitmapstart As Integer)
 
-        Dim gMulti As Graphics = Graphics.FromImage(buffer)
+        Dim gbuffer As Graphics = Graphics.FromImage(buffer)
         Dim row As DataRowView
         Dim xX As Integer
         Dim vx As Integer
         Dim dT As DateTime
         Dim tv As DataView
-        Dim aantal As Integer
+        Dim zender As Integer
         Dim aFont As New Font("Tahoma", 8, FontStyle.Regular)
 
         Dim g As Graphics = Graphics.FromImage(bz)
@@ -182,14 +182,14 @@ Partial Public Class Form1
         Dim prood As Pen = New Pen(Color.Red, 1)
         Dim pwit As Pen = New Pen(Color.FromArgb(160, 160, 160), 1)
         Dim bwit As Brush = New SolidBrush(Color.AntiqueWhite)
-        Dim bgray As SolidBrush = New SolidBrush(Color.DarkGray)
+        Dim bblok As SolidBrush = New SolidBrush(Color.DarkGray)
 
         Label1.Text = datum(ltod(d0), True)
         Label1.Refresh()
         Me.Text = "FBTV - " & datum(ltod(d0), True)
 
 
-        gMulti.FillRectangle(zwart, 0, 0, 5100, 306)
+        gbuffer.FillRectangle(zwart, 0, 0, 5100, 306)
 
         For vx = 1 To 17
             'teken naamcolom; vaste tijdbalk
@@ -220,19 +220,19 @@ Partial Public Class Form1
         For Each row In tv
             vx += 1
             'teken blokje
-            aantal = row("Z")
+            zender = row("Z")
             xX = 3 * (row("S") - bitmapstart)
             ' A programme that starts before the bitmap's day is drawn from the left edge
             ' instead of at a negative x, up to its real end.
             If xX < 0 Then xX = -1
             ' Only the low four bits of C choose the colour, so the index stays within 0 to
             ' 15.
-            bgray.Color = aC(row("C") And &HF)
-            gMulti.FillRectangle(bgray, xX + 1, zH * aantal - zH, 3 * (row("S") + row("L") - bitmapstart) - xX - 1, zH - 1)
-            gMulti.DrawLine(pwit, xX, zH * aantal - zH, xX, zH * aantal - 2)
-            gMulti.DrawLine(pgray, xX, zH * aantal - 1, 3 * (row("S") + row("L") - bitmapstart), zH * aantal - 1)
+            bblok.Color = aC(row("C") And &HF)
+            gbuffer.FillRectangle(bblok, xX + 1, zH * zender - zH, 3 * (row("S") + row("L") - bitmapstart) - xX - 1, zH - 1)
+            gbuffer.DrawLine(pwit, xX, zH * zender - zH, xX, zH * zender - 2)
+            gbuffer.DrawLine(pgray, xX, zH * zender - 1, 3 * (row("S") + row("L") - bitmapstart), zH * zender - 1)
             If xX < 0 Then xX = -1
-            gMulti.DrawString(row("T"), aFont, bwit, xX + 3, zH * aantal - zH)
+            gbuffer.DrawString(row("T"), aFont, bwit, xX + 3, zH * zender - zH)
 
             ' Copies the partly drawn buffer to the screen every 50 programmes, so the grid
             ' fills in while a long day draws.
@@ -245,7 +245,7 @@ Partial Public Class Form1
         Next
         ' The red line marks dNow relative to the day start and spans only the first 11 rows.
         dNow = dtol(Now)
-        gMulti.DrawLine(prood, 3 * (dNow - d0), 0, 3 * (dNow - d0), zH * 11)
+        gbuffer.DrawLine(prood, 3 * (dNow - d0), 0, 3 * (dNow - d0), zH * 11)
         pb.DrawImage(buffer, -nX, 0)
         PictureBox1.Image = pbbmp
 
@@ -275,23 +275,23 @@ Partial Public Class Form1
         Dim r As New Rectangle(0, 0, 16, 16)
         g.DrawImage(ImageList1.Images(6), 0, 0)
 
-        Dim zwart As Brush
+        Dim donker As Brush
         Dim bact As Brush
         If percent > 60 Then
             bact = New SolidBrush(Color.FromArgb(0, 255, 0))
-            zwart = New SolidBrush(Color.FromArgb(0, 127, 0))
+            donker = New SolidBrush(Color.FromArgb(0, 127, 0))
         ElseIf percent > 30 Then
             bact = New SolidBrush(Color.FromArgb(255, 255, 0))
-            zwart = New SolidBrush(Color.FromArgb(127, 127, 0))
+            donker = New SolidBrush(Color.FromArgb(127, 127, 0))
         Else
             bact = New SolidBrush(Color.FromArgb(255, 0, 0))
-            zwart = New SolidBrush(Color.FromArgb(127, 0, 0))
+            donker = New SolidBrush(Color.FromArgb(127, 0, 0))
         End If
         ' Maps 0 to 100 percent to a bar up to 12 pixels high, growing up from y 15. For
         ' example, 50% gives 6 pixels from y 9. If the power query fails, percent stays 0 and
         ' the bar is empty and red.
         g.FillRectangle(bact, 5, 15 - CInt(Int(percent / 8.33)), 6, CInt(Int(percent / 8.33)))
-        g.FillRectangle(zwart, 5, 15 - CInt(Int(percent / 8.33)), 1, CInt(Int(percent / 8.33)))
+        g.FillRectangle(donker, 5, 15 - CInt(Int(percent / 8.33)), 1, CInt(Int(percent / 8.33)))
         ' The seven designed images fill indexes 0 to 6, and index 7 holds the generated
         ' battery icon. The old one is removed first so the count stays at 8 and button 7
         ' always shows the newest.
@@ -305,7 +305,7 @@ Partial Public Class Form1
         g.Dispose()
         ia.Dispose()
         bact.Dispose()
-        zwart.Dispose()
+        donker.Dispose()
         ImageList1.Images.Add(bmp)
         ToolBarButton7.ImageIndex = 7
         Me.Refresh()
