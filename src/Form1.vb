@@ -25,8 +25,8 @@ Partial Public Class Form1
     Dim dNu As DateTime                     'actuele datum&tijd
     Dim zbmp As New Bitmap(60, 306, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
     Dim bz As New Bitmap(60, 306, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
-    Dim bt As New Bitmap(260, 18, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
-    Dim btgroot As New Bitmap(5100, 18, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+    Dim bt As New Bitmap(260, zH, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+    Dim btgroot As New Bitmap(5100, zH, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
     Dim tijdbuf As Graphics
     Dim teller As Integer
     Dim pb As Graphics
@@ -336,7 +336,7 @@ Partial Public Class Form1
 
     Private Sub PictureBox2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseMove
         Dim gz As Graphics = Graphics.FromImage(zbmp)
-        Dim piTVheight
+        Dim piTVheight As Integer
         If OS > 4 Then
             If SystemSettings.ScreenOrientation = ScreenOrientation.Angle270 Or Screen.PrimaryScreen.Bounds.Height < 300 Then
                 piTVheight = 186
